@@ -3,7 +3,7 @@ Option Strict On
 Imports System.Security.Cryptography
 
 Public Class cls_staz
-    Private Const m_enc_key As String = "ENC_KEY_PLACEHOLDER"
+    Private Const m_enc_key As String = "ENCKEYPLACEHOLDER"
     Private Const m_key_size As Integer = 4 * 5 'add '-' after every 5th char
     Private Const m_key_delimeter As String = "-"
 

@@ -9,7 +9,7 @@ Public Class cls_streg
     Private Const m_reg_section As String = "settings"
 
     Private Const m_evaluation_period As Long = 30
-    Private Const m_enc_key As String = "ENC_KEY_PLACEHOLDER"
+    Private Const m_enc_key As String = "ENCKEYPLACEHOLDER"
 
     Private Const m_username_key As String = "key5"
     Private Const m_date_inst_key As String = "key6"
