@@ -170,6 +170,10 @@ Partial Class frm_main
         Me.dg_documents.Size = New System.Drawing.Size(592, 353)
         Me.dg_documents.TabIndex = 0
         '
+        'dlg_file_open
+        '
+        Me.dlg_file_open.Multiselect = True
+        '
         'frm_main
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)

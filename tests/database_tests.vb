@@ -1,18 +1,6 @@
 Imports solvera
 
 Public Class database_tests
-    Private Shared Function new_db(ByVal main As main_harness, ByVal db_path As String, ByVal password As String) As String
-        main.m_on_dialog = Sub(dialog)
-                               Dim frm As frm_new_db = DirectCast(dialog, frm_new_db)
-                               frm.txt_db_path.Text = db_path
-                               frm.txt_password.Text = password
-                               frm.txt_reenter_password.Text = password
-                               frm.cmd_ok.PerformClick()
-                           End Sub
-        main.mnu_file_new.PerformClick()
-        Return main.m_db_bl.db_file
-    End Function
-
     <Fact>
     Public Sub core_new_database_keeps_a_text_behind_its_password()
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "core.stf")
@@ -36,7 +24,7 @@ Public Class database_tests
     <Fact>
     Public Sub j3_new_database_appends_stf_and_opens_it()
         Using main As New main_harness
-            Dim db_file As String = new_db(main, Path.Combine(main_harness.temp_dir(), "first"), "pw")
+            Dim db_file As String = main.new_db(Path.Combine(main_harness.temp_dir(), "first"), "pw")
             Assert.EndsWith("first.stf", db_file)
             Assert.True(File.Exists(db_file))
             Assert.True(main.mnu_document.Enabled)
@@ -49,7 +37,7 @@ Public Class database_tests
     Public Sub j4_j5_j6_j16_open_lists_documents_and_close_empties_the_grid()
         Dim db_path As String
         Using main As New main_harness
-            db_path = new_db(main, Path.Combine(main_harness.temp_dir(), "list.stf"), "pw")
+            db_path = main.new_db(Path.Combine(main_harness.temp_dir(), "list.stf"), "pw")
             main.m_db_bl.add_document("b note", "home", "Text", "bee", "")
             main.m_db_bl.add_document("a note", "work", "Text", "a longer text", "")
             Dim dt As DataTable = main.m_dt_grid

@@ -1,3 +1,5 @@
+Imports solvera
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -21,6 +23,32 @@ Friend Class main_harness
             frm.Show()
             m_on_dialog(frm)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' File › New, as a user fills it in.
+    ''' </summary>
+    Public Function new_db(ByVal db_path As String, ByVal password As String) As String
+        m_on_dialog = Sub(dialog)
+                          Dim frm As frm_new_db = DirectCast(dialog, frm_new_db)
+                          frm.txt_db_path.Text = db_path
+                          frm.txt_password.Text = password
+                          frm.txt_reenter_password.Text = password
+                          frm.cmd_ok.PerformClick()
+                      End Sub
+        mnu_file_new.PerformClick()
+        Return m_db_bl.db_file
+    End Function
+
+    Public Function row_of(ByVal doc_name As String) As DataRowView
+        Return m_dv_grid.Cast(Of DataRowView).Single(Function(row) CStr(row("Name")) = doc_name)
+    End Function
+
+    ''' <summary>
+    ''' A window gets Activated from the window manager, which Xvfb lacks.
+    ''' </summary>
+    Public Shared Sub raise_activated(ByVal frm As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {EventArgs.Empty})
     End Sub
 
     Public Shared Function temp_dir() As String

@@ -1,0 +1,143 @@
+Imports solvera
+
+Public Class document_tests
+    Private Shared Function make_file(ByVal dir As String, ByVal file_name As String, ByVal size As Integer) As String
+        Dim data(size - 1) As Byte
+        Dim rnd As New Random(size)
+        rnd.NextBytes(data)
+        Dim file_path As String = Path.Combine(dir, file_name)
+        File.WriteAllBytes(file_path, data)
+        Return file_path
+    End Function
+
+    <Fact>
+    Public Sub j7_add_text_saves_and_offers_used_categories()
+        Using main As New main_harness
+            main.Show()
+            main.new_db(Path.Combine(main_harness.temp_dir(), "texts.stf"), "pw")
+            main.m_on_dialog = Sub(dialog)
+                                   Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
+                                   frm.txt_doc_name.Text = "first"
+                                   frm.cmb_doc_category.Text = "work"
+                                   frm.txt_doc_text.Text = "one"
+                                   frm.cmd_save.PerformClick()
+                                   Assert.True(frm.Visible)
+                                   Assert.Equal("", frm.txt_doc_text.Text)
+                                   frm.txt_doc_name.Text = "second"
+                                   frm.txt_doc_text.Text = "two"
+                                   frm.cmd_save_close.PerformClick()
+                                   Assert.True(frm.IsDisposed)
+                               End Sub
+            main.mnu_document_add_text.PerformClick()
+            Assert.Equal(2, main.m_dt_grid.Rows.Count)
+            Assert.Equal("work", main.row_of("first")("Category"))
+            Assert.Equal("two", main.m_db_bl.get_document(CStr(main.row_of("second")("ID"))))
+
+            Dim categories As Object() = Nothing
+            main.m_on_dialog = Sub(dialog)
+                                   Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
+                                   main_harness.raise_activated(frm)
+                                   categories = frm.cmb_doc_category.Items.Cast(Of Object).ToArray()
+                                   frm.Close()
+                               End Sub
+            main.mnu_document_add_text.PerformClick()
+            Assert.Contains("work", categories)
+
+            Assert.Equal("Document name can not be blank", Assert.ThrowsAny(Of Exception)(Sub() main.m_db_bl.add_document("", "", "Text", "x", "")).Message)
+            Assert.Equal("Text can not be blank", Assert.ThrowsAny(Of Exception)(Sub() main.m_db_bl.add_document("x", "", "Text", "", "")).Message)
+            Assert.Equal(2, main.m_dt_grid.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub j8_j11_files_come_back_byte_for_byte_and_cancel_leaves_none()
+        Dim dir As String = main_harness.temp_dir()
+        Using main As New main_harness
+            main.new_db(Path.Combine(dir, "files.stf"), "pw")
+            For Each size As Integer In New Integer() {10000, 4088}
+                Dim file_path As String = make_file(dir, "data" & size & ".bin", size)
+                main.m_db_bl.add_document(Path.GetFileName(file_path), "", "File", "", file_path)
+                Dim row As DataRowView = main.row_of("data" & size & ".bin")
+                Assert.Equal(CLng(size), row("Size"))
+                Assert.Equal(file_path, row("File Name"))
+                main.m_db_bl.extract_document(CStr(row("ID")), file_path & ".out")
+                Assert.Equal(File.ReadAllBytes(file_path), File.ReadAllBytes(file_path & ".out"))
+            Next
+
+            Dim labels As String = ""
+            Dim cancel As cls_bl_db.add_document_progressEventHandler =
+                Sub(percent As Double, size As Long, processed As Long, ByRef cancel_flag As Boolean)
+                    Dim frm As frm_progress = Application.OpenForms.OfType(Of frm_progress).Single()
+                    labels = frm.lbl_document_name.Text & "|" & frm.lbl_document_size.Text
+                    frm.m_cancel_flag = True
+                End Sub
+            AddHandler main.m_db_bl.add_document_progress, cancel
+            Dim big_file As String = make_file(dir, "big.bin", 3 * 1024 * 1024)
+            main.m_db_bl.add_document("big.bin", "", "File", "", big_file)
+            RemoveHandler main.m_db_bl.add_document_progress, cancel
+            Assert.Equal("big.bin|Document size: 3145728 bytes", labels)
+            Assert.Empty(Application.OpenForms.OfType(Of frm_progress))
+            Assert.Equal(2, main.m_dt_grid.Rows.Count)
+            Assert.Equal(2, main.m_db_bl.get_sta_list().Count)
+            main.mnu_file_close.PerformClick()
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub j9_view_shows_the_text_and_saves_the_edit_in_its_place()
+        Using main As New main_harness
+            main.Show()
+            main.new_db(Path.Combine(main_harness.temp_dir(), "view.stf"), "pw")
+            main.m_db_bl.add_document("first", "work", "Text", "one", "")
+            main.m_db_bl.add_document("second", "", "Text", "two", "")
+            Dim shown As String = Nothing
+            main.m_on_dialog = Sub(dialog)
+                                   Dim frm As frm_text_view = DirectCast(dialog, frm_text_view)
+                                   main_harness.raise_activated(frm)
+                                   shown = frm.xpc_document.CaptionText & "|" & frm.txt_document.Text & "|" & frm.cmd_save_close.Enabled
+                                   frm.txt_document.Text = "one, edited"
+                                   frm.cmd_save_close.PerformClick()
+                               End Sub
+            main.dg_documents.CurrentRowIndex = main.m_dv_grid.Cast(Of DataRowView).ToList().FindIndex(Function(row) CStr(row("Name")) = "first")
+            main.mnu_document_view.PerformClick()
+            Assert.Equal("first|one|False", shown)
+            Assert.Equal(2, main.m_dt_grid.Rows.Count)
+            Assert.Equal("work", main.row_of("first")("Category"))
+            Assert.Equal("one, edited", main.m_db_bl.get_document(CStr(main.row_of("first")("ID"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub j10_file_is_extracted_to_a_work_folder_that_goes_with_the_window()
+        Dim dir As String = main_harness.temp_dir()
+        Dim main As New main_harness
+        main.Show()
+        main.new_db(Path.Combine(dir, "open.stf"), "pw")
+        Dim file_path As String = make_file(dir, "picture.png", 5000)
+        main.m_db_bl.add_document("picture.png", "", "File", "", file_path)
+        Dim work_file As String = main.extract_to_work_folder(main.row_of("picture.png"))
+        Assert.Equal(Path.Combine(main.m_work_folder, "picture.png"), work_file)
+        Assert.Equal(File.ReadAllBytes(file_path), File.ReadAllBytes(work_file))
+        main.Close()
+        Assert.False(Directory.Exists(main.m_work_folder))
+    End Sub
+
+    <Fact>
+    Public Sub j12_deleted_document_leaves_the_list_and_its_neighbours_stay_readable()
+        Dim db_path As String = Path.Combine(main_harness.temp_dir(), "delete.stf")
+        Using main As New main_harness
+            main.new_db(db_path, "pw")
+            For Each doc_name As String In New String() {"a", "b", "c"}
+                main.m_db_bl.add_document(doc_name, "", "Text", doc_name & " text", "")
+            Next
+            main.m_db_bl.delete_document(CStr(main.row_of("b")("ID")))
+            Assert.Equal(2, main.m_dt_grid.Rows.Count)
+            main.mnu_file_close.PerformClick()
+            main.m_db_bl.open_db(db_path, "pw", False)
+            Assert.Equal(New String() {"a", "c"}, main.m_dt_grid.Rows.Cast(Of DataRow).Select(Function(row) CStr(row("Name"))).ToArray())
+            Assert.Equal("c text", main.m_db_bl.get_document(CStr(main.row_of("c")("ID"))))
+            Assert.Equal("a text", main.m_db_bl.get_document(CStr(main.row_of("a")("ID"))))
+        End Using
+    End Sub
+End Class
