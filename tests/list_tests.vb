@@ -3,15 +3,14 @@ Imports solvera
 Public Class list_tests
     Private Shared ReadOnly m_texts As String() = {"milk & <eggs>" & vbLf & "bread", "say ""hi""" & vbCrLf & "twice"}
 
-    Private Shared Function filled_db(ByVal main As main_harness, ByVal dir As String) As String
+    Private Shared Sub filled_db(ByVal main As main_harness, ByVal dir As String)
         main.new_db(Path.Combine(dir, "source.stf"), "pw")
         main.m_db_bl.add_document("shopping", "home", "Text", m_texts(0), "")
         main.m_db_bl.add_document("quote", "", "Text", m_texts(1), "")
         Dim file_path As String = Path.Combine(dir, "a.bin")
         File.WriteAllBytes(file_path, New Byte() {1, 2, 3})
         main.m_db_bl.add_document("a.bin", "files", "File", "", file_path)
-        Return file_path
-    End Function
+    End Sub
 
     <Fact>
     Public Sub j14_j15_xml_export_imports_into_a_new_database()
