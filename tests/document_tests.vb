@@ -10,11 +10,21 @@ Public Class document_tests
         Return file_path
     End Function
 
+    ''' <summary>
+    ''' The progress windows that frm_main opens while the test runs.
+    ''' </summary>
+    Private Shared Function progress_windows(ByVal main As main_harness) As List(Of Form)
+        Dim windows As New List(Of Form)
+        AddHandler main.m_db_bl.add_document_started, Sub(unit) windows.AddRange(Application.OpenForms.OfType(Of frm_progress))
+        Return windows
+    End Function
+
     <Fact>
     Public Sub j7_add_text_saves_and_offers_used_categories()
         Using main As New main_harness
             main.Show()
             main.new_db(Path.Combine(main_harness.temp_dir(), "texts.stf"), "pw")
+            Dim progress As List(Of Form) = progress_windows(main)
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
                                    frm.txt_doc_name.Text = "first"
@@ -26,9 +36,11 @@ Public Class document_tests
                                    frm.txt_doc_name.Text = "second"
                                    frm.txt_doc_text.Text = "two"
                                    frm.cmd_save_close.PerformClick()
-                                   Assert.True(frm.IsDisposed)
+                                   Assert.False(frm.Visible)
                                End Sub
             main.mnu_document_add_text.PerformClick()
+            Assert.Equal(2, progress.Count)
+            Assert.DoesNotContain(progress, Function(frm) frm.Visible)
             Assert.Equal(2, main.m_dt_grid.Rows.Count)
             Assert.Equal("work", main.row_of("first")("Category"))
             Assert.Equal("two", main.m_db_bl.get_document(CStr(main.row_of("second")("ID"))))
@@ -91,6 +103,7 @@ Public Class document_tests
             main.new_db(Path.Combine(main_harness.temp_dir(), "view.stf"), "pw")
             main.m_db_bl.add_document("first", "work", "Text", "one", "")
             main.m_db_bl.add_document("second", "", "Text", "two", "")
+            Dim progress As List(Of Form) = progress_windows(main)
             Dim shown As String = Nothing
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_text_view = DirectCast(dialog, frm_text_view)
@@ -102,6 +115,7 @@ Public Class document_tests
             main.dg_documents.CurrentRowIndex = main.m_dv_grid.Cast(Of DataRowView).ToList().FindIndex(Function(row) CStr(row("Name")) = "first")
             main.mnu_document_view.PerformClick()
             Assert.Equal("first|one|False", shown)
+            Assert.False(Assert.Single(progress).Visible)
             Assert.Equal(2, main.m_dt_grid.Rows.Count)
             Assert.Equal("work", main.row_of("first")("Category"))
             Assert.Equal("one, edited", main.m_db_bl.get_document(CStr(main.row_of("first")("ID"))))

@@ -4,7 +4,8 @@ Imports solvera
 
 ''' <summary>
 ''' frm_main behind the licence check: its Load is skipped unless a test asks for it, and its
-''' dialogs are shown modelessly and handed to the test instead of blocking it.
+''' dialogs are shown modally, as the program shows them, and handed to the test once on screen;
+''' a dialog the test leaves open is closed, and one without a test's hand is not shown.
 ''' </summary>
 Friend Class main_harness
     Inherits solvera.frm_main
@@ -19,10 +20,18 @@ Friend Class main_harness
 
     Protected Overrides Sub show_dialog(ByVal frm As Form)
         m_dialogs.Add(frm)
-        If m_on_dialog IsNot Nothing Then
-            frm.Show()
-            m_on_dialog(frm)
-        End If
+        If m_on_dialog Is Nothing Then Exit Sub
+        Dim failure As Exception = Nothing
+        AddHandler frm.Shown, Sub()
+                                  Try
+                                      m_on_dialog(frm)
+                                  Catch ex As Exception
+                                      failure = ex
+                                  End Try
+                                  If frm.Visible Then frm.Close()
+                              End Sub
+        MyBase.show_dialog(frm)
+        If failure IsNot Nothing Then Throw failure
     End Sub
 
     ''' <summary>
