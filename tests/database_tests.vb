@@ -34,7 +34,7 @@ Public Class database_tests
     End Sub
 
     <Fact>
-    Public Sub j4_j5_j6_j16_open_lists_documents_and_close_empties_the_grid()
+    Public Sub j4_j5_j6_j16_open_lists_documents_and_close_empties_the_grid_and_the_layout_outlives_a_wrong_password()
         Dim db_path As String
         Using main As New main_harness
             db_path = main.new_db(Path.Combine(main_harness.temp_dir(), "list.stf"), "pw")
@@ -63,6 +63,8 @@ Public Class database_tests
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_open_db = DirectCast(dialog, frm_open_db)
                                    offered = frm.txt_db_path.Text
+                                   ' a wrong password first: the saved layout must outlive it
+                                   Assert.ThrowsAny(Of Exception)(Sub() frm.m_db_bl.open_db(offered, "wrong", False))
                                    frm.txt_password.Text = "pw"
                                    frm.cmd_ok.PerformClick()
                                End Sub
