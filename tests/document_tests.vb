@@ -123,18 +123,34 @@ Public Class document_tests
     End Sub
 
     <Fact>
-    Public Sub j10_file_is_extracted_to_a_work_folder_that_goes_with_the_window()
+    Public Sub j10_view_hands_the_extracted_file_to_xdg_open_and_the_work_folder_goes_with_the_window()
         Dim dir As String = main_harness.temp_dir()
-        Dim main As New main_harness
-        main.Show()
-        main.new_db(Path.Combine(dir, "open.stf"), "pw")
-        Dim file_path As String = make_file(dir, "picture.png", 5000)
-        main.m_db_bl.add_document("picture.png", "", "File", "", file_path)
-        Dim work_file As String = main.extract_to_work_folder(main.row_of("picture.png"))
-        Assert.Equal(Path.Combine(main.m_work_folder, "picture.png"), work_file)
-        Assert.Equal(File.ReadAllBytes(file_path), File.ReadAllBytes(work_file))
-        main.Close()
-        Assert.False(Directory.Exists(main.m_work_folder))
+        Dim opened As String = Path.Combine(dir, "opened")
+        ' an opener on PATH that keeps a copy of the file it is handed
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & opened & ".part"" && mv """ & opened & ".part"" """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(dir, "xdg-open") & """").WaitForExit()
+        Dim path_before As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & path_before)
+        Try
+            Dim main As New main_harness
+            main.Show()
+            main.new_db(Path.Combine(dir, "open.stf"), "pw")
+            Dim file_path As String = make_file(dir, "my picture.png", 5000)
+            main.m_db_bl.add_document("my picture.png", "", "File", "", file_path)
+            main.dg_documents.CurrentRowIndex = 0
+            main.mnu_document_view.PerformClick()
+            For i As Integer = 1 To 50
+                If File.Exists(opened) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Empty(main.m_message_boxes)
+            Assert.Equal(File.ReadAllBytes(file_path), File.ReadAllBytes(opened))
+            Assert.True(File.Exists(Path.Combine(main.m_work_folder, "my picture.png")))
+            main.Close()
+            Assert.False(Directory.Exists(main.m_work_folder))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path_before)
+        End Try
     End Sub
 
     <Fact>

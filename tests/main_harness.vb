@@ -13,6 +13,23 @@ Friend Class main_harness
     Public m_run_load As Boolean = False
     Public m_dialogs As New List(Of Form)
     Public m_on_dialog As Action(Of Form)
+    ''' <summary>
+    ''' The message boxes that the program opened, each closed after a second: a fault that the
+    ''' program shows in one fails a test instead of blocking it.
+    ''' </summary>
+    Public m_message_boxes As New List(Of String)
+    Private WithEvents m_message_box_timer As New Timer With {.Interval = 1000, .Enabled = True}
+
+    Private Sub m_message_box_timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_message_box_timer.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(open) open.GetType().Name = "MessageBoxForm").ToList()
+            m_message_boxes.Add(frm.Text)
+            frm.Close()
+        Next
+    End Sub
+
+    Public Sub New()
+        AddHandler Disposed, Sub() m_message_box_timer.Dispose()
+    End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         If m_run_load Then MyBase.OnLoad(e)
