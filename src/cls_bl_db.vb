@@ -496,8 +496,8 @@ Public Class cls_bl_db
     Public Sub save_changed_document(ByVal doc_id As String, ByVal doc_text As String)
         Dim cur_unit As s_unit
         find_unit(doc_id, cur_unit)
-        delete_document(doc_id)
         add_document(cur_unit.sta_name, cur_unit.sta_category, cur_unit.sta_type, doc_text, "")
+        delete_document(doc_id)
 
     End Sub
 

@@ -119,6 +119,18 @@ Public Class document_tests
             Assert.Equal(2, main.m_dt_grid.Rows.Count)
             Assert.Equal("work", main.row_of("first")("Category"))
             Assert.Equal("one, edited", main.m_db_bl.get_document(CStr(main.row_of("first")("ID"))))
+
+            ' a text emptied in the view is refused with a message, and the document keeps its text
+            main.m_on_dialog = Sub(dialog)
+                                   Dim frm As frm_text_view = DirectCast(dialog, frm_text_view)
+                                   main_harness.raise_activated(frm)
+                                   frm.txt_document.Text = ""
+                                   frm.cmd_save_close.PerformClick()
+                               End Sub
+            main.dg_documents.CurrentRowIndex = main.m_dv_grid.Cast(Of DataRowView).ToList().FindIndex(Function(row) CStr(row("Name")) = "first")
+            main.mnu_document_view.PerformClick()
+            Assert.Single(main.m_message_boxes)
+            Assert.Equal("one, edited", main.m_db_bl.get_document(CStr(main.row_of("first")("ID"))))
         End Using
     End Sub
 
