@@ -64,23 +64,23 @@ Public Class cls_bl_db
             cur_pos += 4
 
             cur_size = sta_name_len
-            sta_name = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            sta_name = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cur_size = sta_category_len
-            sta_category = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            sta_category = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cur_size = sta_type_len
-            sta_type = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            sta_type = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cur_size = sta_file_name_len
-            sta_file_name = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            sta_file_name = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cur_size = sta_guid_len
-            sta_guid = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            sta_guid = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cnv_byte_to_struct = cur_pos - start_pos
@@ -128,23 +128,23 @@ Public Class cls_bl_db
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(sta_name, sta_name_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(sta_name, sta_name_len))
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(sta_category, sta_category_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(sta_category, sta_category_len))
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(sta_type, sta_type_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(sta_type, sta_type_len))
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(sta_file_name, sta_file_name_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(sta_file_name, sta_file_name_len))
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(sta_guid, sta_guid_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(sta_guid, sta_guid_len))
             Array.Copy(tmp_byte, 0, buffer, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
@@ -188,7 +188,7 @@ Public Class cls_bl_db
             cur_pos += 4
 
             cur_size = password_len
-            password = System.Text.Encoding.Default.GetString(buffer, cur_pos, cur_size)
+            password = System.Text.Encoding.UTF8.GetString(buffer, cur_pos, cur_size)
             cur_pos += cur_size
 
             cnv_byte_to_struct = cur_pos - start_pos
@@ -208,7 +208,7 @@ Public Class cls_bl_db
             Array.Copy(tmp_byte, 0, buf1, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            tmp_byte = New System.Text.ASCIIEncoding().GetBytes(cls_bl_db.pad(password, password_len))
+            tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(password, password_len))
             Array.Copy(tmp_byte, 0, buf1, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
@@ -253,7 +253,7 @@ Public Class cls_bl_db
             m_db_sta_fs = New FileStream(tmp_file, FileMode.CreateNew)
 
             header_buf.password = password
-            header_buf.password_len = Len(header_buf.password)
+            header_buf.password_len = Encoding.UTF8.GetByteCount(header_buf.password)
             header_buf.last_doc_pos = 512
 
             write_header(header_buf)
@@ -359,7 +359,7 @@ Public Class cls_bl_db
 
         disk_size = 0
         Try
-            Dim utf_enc As ASCIIEncoding = New ASCIIEncoding()
+            Dim utf_enc As Encoding = Encoding.UTF8
             Dim unicode_byte() As Byte = utf_enc.GetBytes(in_text)
 
             text_size = unicode_byte.Length
@@ -380,7 +380,7 @@ Public Class cls_bl_db
             Dim data_buf(cur_unit.sta_data_size) As Byte
             Dim tmp_str As String
             Call read_buf(m_db_sta_fs, data_buf, cur_unit.sta_data_size)
-            tmp_str = System.Text.Encoding.Default.GetString(data_buf)
+            tmp_str = System.Text.Encoding.UTF8.GetString(data_buf)
             get_document = tmp_str
         End If
     End Function
@@ -513,10 +513,10 @@ Public Class cls_bl_db
         doc_id = System.Guid.NewGuid.ToString("N")
 
         read_header(header)
-        cur_unit.sta_name_len = Len(doc_name)
-        cur_unit.sta_category_len = Len(doc_category)
-        cur_unit.sta_type_len = Len(doc_type)
-        cur_unit.sta_file_name_len = Len(doc_path)
+        cur_unit.sta_name_len = Encoding.UTF8.GetByteCount(doc_name)
+        cur_unit.sta_category_len = Encoding.UTF8.GetByteCount(doc_category)
+        cur_unit.sta_type_len = Encoding.UTF8.GetByteCount(doc_type)
+        cur_unit.sta_file_name_len = Encoding.UTF8.GetByteCount(doc_path)
         cur_unit.sta_name = doc_name
         cur_unit.sta_category = doc_category
         cur_unit.sta_type = doc_type
@@ -606,12 +606,13 @@ Public Class cls_bl_db
     End Function
 
     Public Shared Function pad(ByVal in_str As String, ByVal length As Integer) As String
-        If Len(in_str) > length Then
+        Dim in_len As Integer = Encoding.UTF8.GetByteCount(in_str)
+        If in_len > length Then
             pad = Left(in_str, length)
-        ElseIf Len(in_str) = length Then
+        ElseIf in_len = length Then
             pad = in_str
-        ElseIf Len(in_str) < length Then
-            pad = in_str & Space(length - Len(in_str))
+        ElseIf in_len < length Then
+            pad = in_str & Space(length - in_len)
         End If
     End Function
 
@@ -701,7 +702,7 @@ Public Class cls_bl_db
         End If
 
         header.password = new_password
-        header.password_len = Len(new_password)
+        header.password_len = Encoding.UTF8.GetByteCount(new_password)
 
         write_header(header)
     End Sub

@@ -5,19 +5,19 @@ Public Class database_tests
     Public Sub core_new_database_keeps_a_text_behind_its_password()
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "core.stf")
         Dim db As New cls_bl_db
-        db.open_db(db_path, "secret", True)
-        db.add_document("note", "work", "Text", "hello world", "")
+        db.open_db(db_path, "sécret", True)
+        db.add_document("nöte", "büro", "Text", "héllo wörld", "")
         db.close_db()
 
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() db.open_db(db_path, "wrong", False))
         Assert.Equal("Invalid Password", ex.Message)
         Assert.False(db.is_db_open)
 
-        db.open_db(db_path, "secret", False)
+        db.open_db(db_path, "sécret", False)
         Dim unit As cls_bl_db.s_unit = DirectCast(Assert.Single(db.get_sta_list()), cls_bl_db.s_unit)
-        Assert.Equal("note", unit.sta_name)
-        Assert.Equal("work", unit.sta_category)
-        Assert.Equal("hello world", db.get_document(unit.sta_guid))
+        Assert.Equal("nöte", unit.sta_name)
+        Assert.Equal("büro", unit.sta_category)
+        Assert.Equal("héllo wörld", db.get_document(unit.sta_guid))
         db.close_db()
     End Sub
 
@@ -84,11 +84,11 @@ Public Class database_tests
         db.open_db(db_path, "old", True)
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() db.change_password("wrong", "new"))
         Assert.Equal("Current password is invalid.", ex.Message)
-        db.change_password("old", "new")
+        db.change_password("old", "nëw")
         db.close_db()
 
         Assert.ThrowsAny(Of Exception)(Sub() db.open_db(db_path, "old", False))
-        db.open_db(db_path, "new", False)
+        db.open_db(db_path, "nëw", False)
         Assert.True(db.is_db_open)
         db.close_db()
     End Sub

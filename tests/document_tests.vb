@@ -147,8 +147,8 @@ Public Class document_tests
             Dim main As New main_harness
             main.Show()
             main.new_db(Path.Combine(dir, "open.stf"), "pw")
-            Dim file_path As String = make_file(dir, "my picture.png", 5000)
-            main.m_db_bl.add_document("my picture.png", "", "File", "", file_path)
+            Dim file_path As String = make_file(dir, "my pictüre.png", 5000)
+            main.m_db_bl.add_document("my pictüre.png", "", "File", "", file_path)
             main.dg_documents.CurrentRowIndex = 0
             main.mnu_document_view.PerformClick()
             For i As Integer = 1 To 50
@@ -157,7 +157,7 @@ Public Class document_tests
             Next
             Assert.Empty(main.m_message_boxes)
             Assert.Equal(File.ReadAllBytes(file_path), File.ReadAllBytes(opened))
-            Assert.True(File.Exists(Path.Combine(main.m_work_folder, "my picture.png")))
+            Assert.True(File.Exists(Path.Combine(main.m_work_folder, "my pictüre.png")))
             main.Close()
             Assert.False(Directory.Exists(main.m_work_folder))
         Finally
