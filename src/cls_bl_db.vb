@@ -338,7 +338,8 @@ Public Class cls_bl_db
                 End If
 
             Catch ex As System.Exception
-
+                filFile.Close()
+                Throw
             End Try
         End While
 
@@ -367,7 +368,7 @@ Public Class cls_bl_db
                 disk_size = write_buf(m_db_sta_fs, unicode_byte)
             End If
         Catch ex As System.Exception
-
+            Throw
         End Try
     End Sub
 
@@ -547,15 +548,21 @@ Public Class cls_bl_db
 
         RaiseEvent add_document_started(cur_unit)
 
-        If cur_unit.sta_type = "Text" Then
-            Call write_text_to_db(doc_text, m_db_sta_fs.Length, num_data, num_disk_data)
-        Else
-            If write_file_to_db(doc_path, m_db_sta_fs.Length, num_data, num_disk_data) < 0 Then
-                m_db_sta_fs.SetLength(unit_pos)
-                RaiseEvent add_document_finished()
-                Exit Function
+        Try
+            If cur_unit.sta_type = "Text" Then
+                Call write_text_to_db(doc_text, m_db_sta_fs.Length, num_data, num_disk_data)
+            Else
+                If write_file_to_db(doc_path, m_db_sta_fs.Length, num_data, num_disk_data) < 0 Then
+                    m_db_sta_fs.SetLength(unit_pos)
+                    RaiseEvent add_document_finished()
+                    Exit Function
+                End If
             End If
-        End If
+        Catch ex As System.Exception
+            m_db_sta_fs.SetLength(unit_pos)
+            RaiseEvent add_document_finished()
+            Throw
+        End Try
         RaiseEvent add_document_finished()
         cur_unit.sta_data_size = num_data
         cur_unit.sta_data_disk_size = num_disk_data

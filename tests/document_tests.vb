@@ -91,6 +91,12 @@ Public Class document_tests
             Assert.Empty(Application.OpenForms.OfType(Of frm_progress))
             Assert.Equal(2, main.m_dt_grid.Rows.Count)
             Assert.Equal(2, main.m_db_bl.get_sta_list().Count)
+
+            ' a file that can't be read ends the add with its error and closes the progress window
+            Assert.ThrowsAny(Of FileNotFoundException)(Sub() main.m_db_bl.add_document("gone.bin", "", "File", "", Path.Combine(dir, "gone.bin")))
+            Assert.Empty(Application.OpenForms.OfType(Of frm_progress))
+            Assert.Equal(2, main.m_db_bl.get_sta_list().Count)
+            main.m_db_bl.add_document("empty.bin", "", "File", "", make_file(dir, "empty.bin", 0))
             main.mnu_file_close.PerformClick()
         End Using
         Directory.Delete(dir, True)
