@@ -442,7 +442,10 @@ Public Class cls_bl_db
                             Exit While
                         End If
                     Catch ex As System.Exception
-
+                        filFile.Close()
+                        System.IO.File.Delete(out_file_name)
+                        RaiseEvent add_document_finished()
+                        Throw
                     End Try
                 End While
 

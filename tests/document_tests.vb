@@ -99,6 +99,26 @@ Public Class document_tests
             main.m_db_bl.add_document("empty.bin", "", "File", "", make_file(dir, "empty.bin", 0))
             main.mnu_file_close.PerformClick()
         End Using
+
+        ' a database cut short ends the extract with its error and leaves no file
+        Dim db_path As String = Path.Combine(dir, "cut.stf")
+        Dim db As New cls_bl_db
+        db.open_db(db_path, "pw", True)
+        db.add_document("data.bin", "", "File", "", make_file(dir, "data.bin", 10000))
+        Dim id As String = DirectCast(db.get_sta_list()(0), cls_bl_db.s_unit).sta_guid
+        db.close_db()
+        Using fs As New FileStream(db_path, FileMode.Open)
+            fs.SetLength(fs.Length - 100)
+        End Using
+        db.open_db(db_path, "pw", False)
+        Dim finished As Boolean = False
+        AddHandler db.add_document_finished, Sub() finished = True
+        Dim extract As Task = Task.Run(Sub() db.extract_document(id, db_path & ".out"))
+        Assert.True(CType(extract, IAsyncResult).AsyncWaitHandle.WaitOne(10000), "the extract never ends")
+        Assert.True(extract.IsFaulted)
+        Assert.True(finished)
+        Assert.False(File.Exists(db_path & ".out"))
+        db.close_db()
         Directory.Delete(dir, True)
     End Sub
 
