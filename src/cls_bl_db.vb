@@ -260,7 +260,12 @@ Public Class cls_bl_db
 
         Else
             m_db_sta_fs = New FileStream(tmp_file, FileMode.Open)
-            read_header(header_buf)
+            Try
+                read_header(header_buf)
+            Catch ex As System.Exception
+                m_db_sta_fs.Close()
+                Throw
+            End Try
             If header_buf.password <> password Then
                 close_db()
                 Throw New System.Exception("Invalid Password")
