@@ -873,7 +873,7 @@ Public Class cls_bl_db
         sr.WriteLine(" </Style>")
         sr.WriteLine("</Styles>")
 
-        sr.WriteLine("<Worksheet ss:Name=""" & m_db_file & """>")
+        sr.WriteLine("<Worksheet ss:Name=""" & cls_stcommon.fix_xml_str(m_db_file) & """>")
         sr.WriteLine("<Table>")
         sr.WriteLine("<Row>")
 
@@ -962,13 +962,13 @@ Public Class cls_bl_db
             For i = 0 To col_cnt - 1
                 If Not curr_dv.Table.Columns(i).ColumnMapping = MappingType.Hidden Then
                     sr.Write("<TD>")
-                    sr.Write(cur_rowview(i))
+                    sr.Write(cls_stcommon.fix_xml_str(cur_rowview(i)))
                     sr.Write("</TD>")
                 End If
             Next
 
             If CStr(cur_rowview("Type")) = "Text" Then
-                txt_field = """" & get_document(cur_rowview("ID")) & """"
+                txt_field = """" & cls_stcommon.fix_xml_str(get_document(cur_rowview("ID"))) & """"
             Else
                 txt_field = ""
             End If

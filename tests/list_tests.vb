@@ -4,7 +4,7 @@ Public Class list_tests
     Private Shared ReadOnly m_texts As String() = {"milk & <eggs>" & vbLf & "bread", "say ""hi""" & vbCrLf & "twice"}
 
     Private Shared Sub filled_db(ByVal main As main_harness, ByVal dir As String)
-        main.new_db(Path.Combine(dir, "source.stf"), "pw")
+        main.new_db(Path.Combine(dir, "R&D <notes>.stf"), "pw")
         main.m_db_bl.add_document("shopping", "home", "Text", m_texts(0), "")
         main.m_db_bl.add_document("quote", "", "Text", m_texts(1), "")
         Dim file_path As String = Path.Combine(dir, "a.bin")
@@ -50,6 +50,7 @@ Public Class list_tests
                 Next
                 Assert.DoesNotContain(CStr(main.row_of("quote")("ID")), content)
                 Assert.Contains("twice", content)
+                Assert.Contains(If(filter_index = 2, "milk & <eggs>", "milk &amp; &lt;eggs&gt;"), content)
                 Assert.True(content.IndexOf("shopping") < content.IndexOf("quote"))
                 Assert.True(content.IndexOf("quote") < content.IndexOf("a.bin"))
             Next
