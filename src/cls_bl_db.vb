@@ -153,19 +153,15 @@ Public Class cls_bl_db
         End Function
 
         Public Function get_unit_size() As Integer
-            Dim unit_size As Integer
-            unit_size = 4 + 4 + 8 + 8 + _
-                        4 + 4 + 4 + 4 + 4 + _
-                        sta_name_len + sta_category_len + sta_type_len + sta_file_name_len + sta_guid_len
-            get_unit_size = unit_size
+            get_unit_size = 4 + 4 + 8 + 8 + _
+                            4 + 4 + 4 + 4 + 4 + _
+                            sta_name_len + sta_category_len + sta_type_len + sta_file_name_len + sta_guid_len
         End Function
 
         Public Function get_unit_crypt_size() As Integer
-            Dim tmp_size As Integer
             Dim tmp_unit_size As Integer
             tmp_unit_size = get_unit_size()
-            tmp_size = tmp_unit_size - tmp_unit_size Mod 8 + 8
-            get_unit_crypt_size = tmp_size
+            get_unit_crypt_size = tmp_unit_size - tmp_unit_size Mod 8 + 8
         End Function
 
     End Structure
@@ -245,8 +241,6 @@ Public Class cls_bl_db
     Public Sub open_db(ByVal file_name As String, ByVal password As String, ByVal is_new As Boolean)
         Dim tmp_file As String
         Dim header_buf As s_header
-        Dim tmp_byte(m_header_size - 1) As Byte
-        Dim missing_size As Integer
         m_db_file = ""
         tmp_file = Trim(file_name)
         If is_new = True Then
@@ -288,8 +282,7 @@ Public Class cls_bl_db
 
     Public Sub write_header(ByVal cur_header As s_header)
         Dim tmp_byte(m_header_size - 1) As Byte
-        Dim size As Integer
-        size = cur_header.cnv_struct_to_byte(tmp_byte)
+        cur_header.cnv_struct_to_byte(tmp_byte)
         m_db_sta_fs.Seek(0, SeekOrigin.Begin)
         Call write_buf(m_db_sta_fs, tmp_byte)
     End Sub
@@ -359,22 +352,15 @@ Public Class cls_bl_db
     End Function
 
     Public Sub write_text_to_db(ByVal in_text As String, ByVal start_offset As Long, ByRef text_size As Integer, ByRef disk_size As Integer)
-        Dim tmp_byte(m_header_size - 1) As Byte
-
         m_db_sta_fs.Seek(m_db_sta_fs.Length, SeekOrigin.Begin)
 
         disk_size = 0
-        Try
-            Dim utf_enc As Encoding = Encoding.UTF8
-            Dim unicode_byte() As Byte = utf_enc.GetBytes(in_text)
+        Dim unicode_byte() As Byte = Encoding.UTF8.GetBytes(in_text)
 
-            text_size = unicode_byte.Length
-            If unicode_byte.Length > 0 Then
-                disk_size = write_buf(m_db_sta_fs, unicode_byte)
-            End If
-        Catch ex As System.Exception
-            Throw
-        End Try
+        text_size = unicode_byte.Length
+        If unicode_byte.Length > 0 Then
+            disk_size = write_buf(m_db_sta_fs, unicode_byte)
+        End If
     End Sub
 
     Public Function get_document(ByVal doc_id As String) As String
@@ -384,10 +370,8 @@ Public Class cls_bl_db
         unit_pos = find_unit(doc_id, cur_unit)
         If unit_pos > m_header_size Then
             Dim data_buf(cur_unit.sta_data_size) As Byte
-            Dim tmp_str As String
             Call read_buf(m_db_sta_fs, data_buf, cur_unit.sta_data_size)
-            tmp_str = System.Text.Encoding.UTF8.GetString(data_buf)
-            get_document = tmp_str
+            get_document = System.Text.Encoding.UTF8.GetString(data_buf)
         End If
     End Function
 
@@ -400,7 +384,6 @@ Public Class cls_bl_db
         Dim cancel_flag As Boolean
         Dim complete_percent As Double
         Dim num_read As Integer
-        Dim semi_complete_flag As Boolean
         Dim unit_pos As Long
         Dim tmp_read_count As Integer
         Dim read_count As Integer
@@ -418,7 +401,6 @@ Public Class cls_bl_db
                 RaiseEvent add_document_started(cur_unit)
 
                 num_data = cur_unit.sta_data_size
-                semi_complete_flag = False
                 num_read = 0
                 read_count = 0
                 While num_data > 0
@@ -494,7 +476,6 @@ Public Class cls_bl_db
 
         unit_pos = find_unit(doc_id, cur_unit)
         If unit_pos > m_header_size Then
-            Dim data_buf(cur_unit.sta_unit_disk_size) As Byte
             cur_unit.sta_data_size = -cur_unit.sta_data_size
             cur_unit.sta_data_disk_size = -cur_unit.sta_data_disk_size
             Call write_unit(unit_pos, cur_unit)
@@ -515,7 +496,6 @@ Public Class cls_bl_db
         Dim cur_unit As s_unit
         Dim num_data As Integer
         Dim num_disk_data As Integer
-        Dim tmp_byte(m_header_size - 1) As Byte
         Dim unit_pos As Long
 
         Dim doc_id As String
@@ -598,12 +578,7 @@ Public Class cls_bl_db
 
     Public Function write_buf(ByVal in_fs As FileStream, ByRef buf() As Byte) As Integer
         Dim write_size As Integer
-        Dim buf_size As Integer
-        buf_size = buf.Length
-        write_size = buf_size - buf_size Mod 8 + 8
-
-        Dim tmp_buf(write_size - 1) As Byte
-        tmp_buf = triple_des_encrypt(buf, "ENCRYPTION_KEY_PLACEHOLDER")
+        Dim tmp_buf() As Byte = triple_des_encrypt(buf, "ENCRYPTION_KEY_PLACEHOLDER")
         write_size = tmp_buf.Length
 
         in_fs.Write(tmp_buf, 0, write_size)
@@ -709,10 +684,8 @@ Public Class cls_bl_db
     Public Sub change_password(ByVal current_password As String, ByVal new_password As String)
         Dim header As s_header
         read_header(header)
-        Dim str1 As String = Trim(current_password)
-        Dim str2 As String = Trim(header.password)
 
-        If str1 <> str2 Then
+        If Trim(current_password) <> Trim(header.password) Then
             Throw New System.Exception("Current password is invalid.")
         End If
 
