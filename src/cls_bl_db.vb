@@ -193,22 +193,22 @@ Public Class cls_bl_db
         Public Function cnv_struct_to_byte(ByRef buffer() As Byte) As Integer
             Dim cur_pos As Integer
             Dim tmp_byte() As Byte
-            Dim buf1(m_header_size - 1) As Byte
+            Dim header_bytes(m_header_size - 1) As Byte
             cur_pos = 0
 
             tmp_byte = System.BitConverter.GetBytes(last_doc_pos)
-            Array.Copy(tmp_byte, 0, buf1, cur_pos, tmp_byte.Length)
+            Array.Copy(tmp_byte, 0, header_bytes, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
             tmp_byte = System.BitConverter.GetBytes(password_len)
-            Array.Copy(tmp_byte, 0, buf1, cur_pos, tmp_byte.Length)
+            Array.Copy(tmp_byte, 0, header_bytes, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
             tmp_byte = System.Text.Encoding.UTF8.GetBytes(cls_bl_db.pad(password, password_len))
-            Array.Copy(tmp_byte, 0, buf1, cur_pos, tmp_byte.Length)
+            Array.Copy(tmp_byte, 0, header_bytes, cur_pos, tmp_byte.Length)
             cur_pos += tmp_byte.Length
 
-            buffer = buf1
+            buffer = header_bytes
 
             cnv_struct_to_byte = buffer.Length
         End Function
@@ -695,7 +695,7 @@ Public Class cls_bl_db
         write_header(header)
     End Sub
 
-    Public Function triple_des_encrypt2(ByVal plain_bytes() As Byte, ByVal key As String) As Byte()
+    Public Function pad_block(ByVal plain_bytes() As Byte, ByVal key As String) As Byte()
         Dim encrypt_size As Integer
         Dim encrypted_bytes() As Byte
 
@@ -706,10 +706,10 @@ Public Class cls_bl_db
         Array.Copy(New System.Text.ASCIIEncoding().GetBytes(StrDup(encrypt_size, "z")), encrypted_bytes, encrypt_size)
         Array.Copy(plain_bytes, encrypted_bytes, plain_bytes.Length)
 
-        triple_des_encrypt2 = encrypted_bytes
+        pad_block = encrypted_bytes
     End Function
 
-    Public Function triple_des_decrypt2(ByVal encrypted_bytes() As Byte, ByVal key As String) As Byte()
+    Public Function unpad_block(ByVal encrypted_bytes() As Byte, ByVal key As String) As Byte()
         Dim i As Integer
         Dim tmp_byte() As Byte
         Dim buf_len As Integer
@@ -728,7 +728,7 @@ Public Class cls_bl_db
 
         ReDim tmp_byte(i)
         Array.Copy(encrypted_bytes, tmp_byte, i + 1)
-        triple_des_decrypt2 = tmp_byte
+        unpad_block = tmp_byte
     End Function
 
     Public Function triple_des_encrypt(ByVal plain_bytes() As Byte, ByVal key As String) As Byte()
@@ -899,7 +899,7 @@ Public Class cls_bl_db
         sr.Close()
     End Sub
 
-    Public Sub export_db3(ByVal export_file As String, ByVal curr_dv As DataView)
+    Public Sub export_db_html(ByVal export_file As String, ByVal curr_dv As DataView)
         Dim sr As StreamWriter
         Dim col_cnt As Integer
         Dim i As Integer
@@ -958,7 +958,7 @@ Public Class cls_bl_db
         sr.Close()
     End Sub
 
-    Public Sub export_db2(ByVal export_file As String, ByVal curr_dv As DataView)
+    Public Sub export_db_text(ByVal export_file As String, ByVal curr_dv As DataView)
         Dim sr As StreamWriter
         Dim col_cnt As Integer
         Dim i As Integer

@@ -3,9 +3,9 @@ Option Explicit On
 Module mod_main
     <STAThread()> _
     Sub main()
-        Dim frm_main_section As New solvera.frm_main
+        Dim main_form As New solvera.frm_main
         Try
-            System.Windows.Forms.Application.Run(frm_main_section)
+            System.Windows.Forms.Application.Run(main_form)
         Catch exp As Exception
             MsgBox(exp.Message & exp.StackTrace)
         End Try
