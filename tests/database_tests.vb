@@ -2,7 +2,7 @@ Imports solvera
 
 Public Class database_tests
     <Fact>
-    Public Sub core_new_database_keeps_a_text_behind_its_password()
+    Public Sub new_database_keeps_a_text_behind_its_password()
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "core.stf")
         Dim db As New cls_bl_db
         db.open_db(db_path, "sécret", True)
@@ -22,7 +22,7 @@ Public Class database_tests
     End Sub
 
     <Fact>
-    Public Sub j3_new_database_appends_stf_and_opens_it()
+    Public Sub new_database_appends_stf_and_opens_it()
         Using main As New main_harness
             Dim db_file As String = main.new_db(Path.Combine(main_harness.temp_dir(), "first"), "pw")
             Assert.EndsWith("first.stf", db_file)
@@ -34,7 +34,7 @@ Public Class database_tests
     End Sub
 
     <Fact>
-    Public Sub j4_j5_j6_j16_open_lists_documents_and_close_empties_the_grid_and_the_layout_outlives_a_wrong_password()
+    Public Sub open_lists_documents_and_close_empties_the_grid_and_the_layout_outlives_a_wrong_password()
         Dim db_path As String
         Using main As New main_harness
             db_path = main.new_db(Path.Combine(main_harness.temp_dir(), "list.stf"), "pw")
@@ -78,7 +78,7 @@ Public Class database_tests
     End Sub
 
     <Fact>
-    Public Sub j13_change_password_needs_the_current_one()
+    Public Sub change_password_needs_the_current_one()
         Dim db As New cls_bl_db
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "pw.stf")
         db.open_db(db_path, "old", True)

@@ -20,7 +20,7 @@ Public Class document_tests
     End Function
 
     <Fact>
-    Public Sub j7_add_text_saves_and_offers_used_categories()
+    Public Sub add_text_saves_and_offers_used_categories()
         Using main As New main_harness
             main.Show()
             main.new_db(Path.Combine(main_harness.temp_dir(), "texts.stf"), "pw")
@@ -62,7 +62,7 @@ Public Class document_tests
     End Sub
 
     <Fact>
-    Public Sub j8_j11_files_come_back_byte_for_byte_and_cancel_leaves_none()
+    Public Sub files_come_back_byte_for_byte_and_cancel_leaves_none()
         Dim dir As String = main_harness.temp_dir()
         Using main As New main_harness
             main.new_db(Path.Combine(dir, "files.stf"), "pw")
@@ -123,7 +123,7 @@ Public Class document_tests
     End Sub
 
     <Fact>
-    Public Sub j9_view_shows_the_text_and_saves_the_edit_in_its_place()
+    Public Sub view_shows_the_text_and_saves_the_edit_in_its_place()
         Using main As New main_harness
             main.Show()
             main.new_db(Path.Combine(main_harness.temp_dir(), "view.stf"), "pw")
@@ -161,7 +161,7 @@ Public Class document_tests
     End Sub
 
     <Fact>
-    Public Sub j10_view_hands_the_extracted_file_to_xdg_open_and_the_work_folder_goes_with_the_window()
+    Public Sub view_hands_the_extracted_file_to_xdg_open_and_the_work_folder_goes_with_the_window()
         Dim dir As String = main_harness.temp_dir()
         Dim opened As String = Path.Combine(dir, "opened")
         ' an opener on PATH that keeps a copy of the file it is handed
@@ -192,7 +192,7 @@ Public Class document_tests
     End Sub
 
     <Fact>
-    Public Sub j12_deleted_document_leaves_the_list_and_its_neighbours_stay_readable()
+    Public Sub deleted_document_leaves_the_list_and_its_neighbours_stay_readable()
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "delete.stf")
         Using main As New main_harness
             main.new_db(db_path, "pw")

@@ -2,7 +2,7 @@ Imports solvera
 
 Public Class licence_tests
     <Fact>
-    Public Sub j1_no_install_date_opens_register_dialog_and_ends_unregistered()
+    Public Sub no_install_date_opens_register_dialog_and_ends_unregistered()
         Assert.Equal(-2L, New cls_streg("SolveRa").get_trial_days())
 
         Using main As New main_harness
@@ -17,7 +17,7 @@ Public Class licence_tests
     End Sub
 
     <Fact>
-    Public Sub j2_made_up_key_is_refused()
+    Public Sub made_up_key_is_refused()
         Dim streg As New cls_streg("SolveRa")
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() streg.register_user("Tester", "ABCDE-FGHIJ-KLMNO-PQRST"))
         Assert.Equal("Invalid Key", ex.Message)

@@ -13,7 +13,7 @@ Public Class list_tests
     End Sub
 
     <Fact>
-    Public Sub j14_j15_xml_export_imports_into_a_new_database()
+    Public Sub xml_export_imports_into_a_new_database()
         Dim dir As String = main_harness.temp_dir()
         Dim xml_file As String = Path.Combine(dir, "list.xml")
         Using source As New main_harness
@@ -36,7 +36,7 @@ Public Class list_tests
     End Sub
 
     <Fact>
-    Public Sub j15_each_format_holds_the_visible_columns_and_texts_in_the_grid_order()
+    Public Sub each_format_holds_the_visible_columns_and_texts_in_the_grid_order()
         Dim dir As String = main_harness.temp_dir()
         Using main As New main_harness
             filled_db(main, dir)
@@ -58,7 +58,7 @@ Public Class list_tests
     End Sub
 
     <Fact>
-    Public Sub j14_spreadsheet_with_a_wrong_header_is_refused()
+    Public Sub spreadsheet_with_a_wrong_header_is_refused()
         Dim dir As String = main_harness.temp_dir()
         Dim xml_file As String = Path.Combine(dir, "wrong.xml")
         File.WriteAllText(xml_file, "<Workbook xmlns=""urn:schemas-microsoft-com:office:spreadsheet""><Worksheet><Table><Row>" &
