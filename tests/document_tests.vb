@@ -195,6 +195,7 @@ Public Class document_tests
     Public Sub deleted_document_leaves_the_list_and_its_neighbours_stay_readable()
         Dim db_path As String = Path.Combine(main_harness.temp_dir(), "delete.stf")
         Using main As New main_harness
+            main.Show()
             main.new_db(db_path, "pw")
             For Each doc_name As String In New String() {"a", "b", "c"}
                 main.m_db_bl.add_document(doc_name, "", "Text", doc_name & " text", "")
@@ -206,6 +207,16 @@ Public Class document_tests
             Assert.Equal(New String() {"a", "c"}, main.m_dt_grid.Rows.Cast(Of DataRow).Select(Function(row) CStr(row("Name"))).ToArray())
             Assert.Equal("c text", main.m_db_bl.get_document(CStr(main.row_of("c")("ID"))))
             Assert.Equal("a text", main.m_db_bl.get_document(CStr(main.row_of("a")("ID"))))
+
+            ' the last row chosen by a click on its row header and deleted as Delete does on Yes: a Close leaves no row in the grid,
+            ' and a click on the list of the next database chooses its row instead of ending the program
+            main.click_row_header(main.m_dv_grid.Count - 1)
+            main.m_db_bl.delete_document(CStr(main.m_dv_grid(main.dg_documents.CurrentRowIndex)("ID")))
+            main.mnu_file_close.PerformClick()
+            Assert.Equal(0, main.dg_documents.VisibleRowCount)
+            main.m_db_bl.open_db(db_path, "pw", False)
+            main.click_row_header(0)
+            Assert.True(main.dg_documents.IsSelected(0))
         End Using
     End Sub
 End Class

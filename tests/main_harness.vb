@@ -66,6 +66,17 @@ Friend Class main_harness
         Return m_db_bl.db_file
     End Function
 
+    ''' <summary>
+    ''' A click on a row's header, as a user chooses a row in the list.
+    ''' </summary>
+    Public Sub click_row_header(ByVal row As Integer)
+        Dim first_cell As Drawing.Rectangle = dg_documents.GetCellBounds(row, 0)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, first_cell.X \ 2, first_cell.Y + first_cell.Height \ 2, 0)
+        For Each handler As String In New String() {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGrid).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dg_documents, New Object() {click})
+        Next
+    End Sub
+
     Public Function row_of(ByVal doc_name As String) As DataRowView
         Return m_dv_grid.Cast(Of DataRowView).Single(Function(row) CStr(row("Name")) = doc_name)
     End Function
