@@ -36,6 +36,7 @@ Public Class cls_stcommon
             out_item = cbo.Items(item_index)
             item_string = cbo.GetItemText(out_item)
             completion_string = item_string.Substring(cbo.Text.Length)
+            If completion_string.Length = 0 Then Return
             combo_string = cbo.Text
             cbo.Text = combo_string & completion_string
             cbo.SelectionStart = combo_string.Length

@@ -28,7 +28,7 @@ Public Class document_tests
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
                                    frm.txt_doc_name.Text = "first"
-                                   frm.cmb_doc_category.Text = "work"
+                                   frm.cmb_doc_category.Text = "Work"
                                    frm.txt_doc_text.Text = "one"
                                    frm.cmd_save.PerformClick()
                                    Assert.True(frm.Visible)
@@ -42,7 +42,7 @@ Public Class document_tests
             Assert.Equal(2, progress.Count)
             Assert.DoesNotContain(progress, Function(frm) frm.Visible)
             Assert.Equal(2, main.m_dt_grid.Rows.Count)
-            Assert.Equal("work", main.row_of("first")("Category"))
+            Assert.Equal("Work", main.row_of("first")("Category"))
             Assert.Equal("two", main.m_db_bl.get_document(CStr(main.row_of("second")("ID"))))
 
             Dim categories As Object() = Nothing
@@ -50,10 +50,21 @@ Public Class document_tests
                                    Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
                                    main_harness.raise_activated(frm)
                                    categories = frm.cmb_doc_category.Items.Cast(Of Object).ToArray()
+                                   ' Shift+W, o, r, k as they are typed: each letter takes the place of the selection, and each key's release raises KeyUp, Shift's too.
+                                   Dim release As Action(Of Keys) = Sub(key) GetType(ComboBox).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cmb_doc_category, New Object() {New KeyEventArgs(key)})
+                                   frm.cmb_doc_category.Focus()
+                                   frm.cmb_doc_category.SelectedText = "W"
+                                   release(Keys.W Or Keys.Shift)
+                                   release(Keys.ShiftKey)
+                                   For Each letter As Char In "ork"
+                                       frm.cmb_doc_category.SelectedText = letter
+                                       release(CType(Asc(Char.ToUpper(letter)), Keys))
+                                   Next
+                                   Assert.Equal("Work", frm.cmb_doc_category.Text)
                                    frm.Close()
                                End Sub
             main.mnu_document_add_text.PerformClick()
-            Assert.Contains("work", categories)
+            Assert.Contains("Work", categories)
 
             Assert.Equal("Document name can not be blank", Assert.ThrowsAny(Of Exception)(Sub() main.m_db_bl.add_document("", "", "Text", "x", "")).Message)
             Assert.Equal("Text can not be blank", Assert.ThrowsAny(Of Exception)(Sub() main.m_db_bl.add_document("x", "", "Text", "", "")).Message)
