@@ -48,10 +48,10 @@ Public Class document_tests
             Dim categories As Object() = Nothing
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_add_document = DirectCast(dialog, frm_add_document)
-                                   main_harness.raise_activated(frm)
+                                   main_harness.raise_event(frm, "OnActivated", EventArgs.Empty)
                                    categories = frm.cmb_doc_category.Items.Cast(Of Object).ToArray()
                                    ' Shift+W, o, r, k as they are typed: each letter takes the place of the selection, and each key's release raises KeyUp, Shift's too.
-                                   Dim release As Action(Of Keys) = Sub(key) GetType(ComboBox).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cmb_doc_category, New Object() {New KeyEventArgs(key)})
+                                   Dim release As Action(Of Keys) = Sub(key) main_harness.raise_event(frm.cmb_doc_category, "OnKeyUp", New KeyEventArgs(key))
                                    frm.cmb_doc_category.Focus()
                                    frm.cmb_doc_category.SelectedText = "W"
                                    release(Keys.W Or Keys.Shift)
@@ -144,7 +144,7 @@ Public Class document_tests
             Dim shown As String = Nothing
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_text_view = DirectCast(dialog, frm_text_view)
-                                   main_harness.raise_activated(frm)
+                                   main_harness.raise_event(frm, "OnActivated", EventArgs.Empty)
                                    shown = frm.xpc_document.CaptionText & "|" & frm.txt_document.Text & "|" & frm.cmd_save_close.Enabled
                                    frm.txt_document.Text = "one, edited"
                                    frm.cmd_save_close.PerformClick()
@@ -160,7 +160,7 @@ Public Class document_tests
             ' a text emptied in the view is refused with a message, and the document keeps its text
             main.m_on_dialog = Sub(dialog)
                                    Dim frm As frm_text_view = DirectCast(dialog, frm_text_view)
-                                   main_harness.raise_activated(frm)
+                                   main_harness.raise_event(frm, "OnActivated", EventArgs.Empty)
                                    frm.txt_document.Text = ""
                                    frm.cmd_save_close.PerformClick()
                                End Sub

@@ -73,7 +73,7 @@ Friend Class main_harness
         Dim first_cell As Drawing.Rectangle = dg_documents.GetCellBounds(row, 0)
         Dim click As New MouseEventArgs(MouseButtons.Left, 1, first_cell.X \ 2, first_cell.Y + first_cell.Height \ 2, 0)
         For Each handler As String In New String() {"OnMouseDown", "OnMouseUp"}
-            GetType(DataGrid).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dg_documents, New Object() {click})
+            raise_event(dg_documents, handler, click)
         Next
     End Sub
 
@@ -82,10 +82,11 @@ Friend Class main_harness
     End Function
 
     ''' <summary>
-    ''' A window gets Activated from the window manager, which Xvfb lacks.
+    ''' Raises a control's event through its protected On… method, as Windows Forms raises it: a window
+    ''' gets Activated from the window manager, which Xvfb lacks, and a key's release comes from the keyboard.
     ''' </summary>
-    Public Shared Sub raise_activated(ByVal frm As Form)
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {EventArgs.Empty})
+    Public Shared Sub raise_event(ByVal ctl As Control, ByVal on_method As String, ByVal e As EventArgs)
+        ctl.GetType().GetMethod(on_method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, New Object() {e})
     End Sub
 
     Public Shared Function temp_dir() As String
